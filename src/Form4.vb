@@ -7,6 +7,7 @@ Public Class Form4
     Dim path2 = "C:\Users\quadario\Desktop\MYSQL_Data_Feed\"
 
     Private Sub Form4_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Timer2.Enabled = True
     End Sub
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Restarts the on-screen count once it reaches 05:00, so the display cycles from 00:00 to

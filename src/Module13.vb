@@ -24,9 +24,9 @@ Module Module13
             sampl = My.Computer.FileSystem.GetFileInfo("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & Form1.ListView8.Items(newval8).Text & ".csv")
             Dim temp50 As String = Form1.ListView8.Items(newval8).Text
 
-            ' Files whose stored value differs from their current last-write time are listed in
+            ' Files whose stored checksum differs from their current checksum are listed in
             ' ListView7.
-            If Form1.ListView6.Items(newval8).Text = sampl.LastWriteTime Then
+            If Form1.ListView6.Items(newval8).Text = FileChecksum.IntegrityCheck(sampl.FullName) Then
 
 
                 newval8 = newval8 + 1

@@ -33,6 +33,7 @@ Module Module14
     End Sub
 
     Sub DisplayHashCode(Operand As String)
+        MsgBox(FileChecksum.IntegrityCheck(Operand))
     End Sub
 
     Sub Test101()

@@ -381,6 +381,14 @@ CheckFg10:      wait2(5)
     ''' <summary>
     ''' Writes "Started" to A1 of the log and saves, then closes that Excel instance.
     ''' </summary>
+    ''' <summary>
+    ''' Marks the per-server load named by Label12 as finished with a done file in the Stuffs
+    ''' folder.
+    ''' </summary>
+    Public Sub Create_DoneFiles()
+        File.WriteAllText(path & Form1.Label12.Text & "_done.txt", Format(Now, "M/d/yyyy h:mm:ss tt"))
+    End Sub
+
     Public Sub DiffsBacktrackExemption_Intialized()
 
         Dim xlsApp As New Microsoft.Office.Interop.Excel.Application

@@ -550,11 +550,11 @@ WAIT_WINSCP:
                                         Continue For
                                     End If
                                     Dim StringToCopy As String
-                                    ' Dropping the first 66 characters of the full path leaves
+                                    ' Dropping the first 63 characters of the full path leaves
                                     ' only the file name when the diff subfolder path is exactly
-                                    ' 66 characters long. The SSIS package name is that file name
+                                    ' 63 characters long. The SSIS package name is that file name
                                     ' minus its last four characters, plus ".dtsx".
-                                    StringToCopy = Right(f, Len(f) - 66)
+                                    StringToCopy = Right(f, Len(f) - 63)
                                     My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
                                     ' Shell returns at once, so every package in a folder starts
                                     ' in parallel. The WAIT_DTEXEC loop below is what holds the
@@ -662,7 +662,7 @@ BATCH_CMD:
                                         Continue For
                                     End If
                                     Dim StringToCopy As String
-                                    StringToCopy = Right(f, Len(f) - 66)
+                                    StringToCopy = Right(f, Len(f) - 63)
                                     My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
                                     Dim munggoso As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
                                     If f.Contains("pk_ping_diff") Then
@@ -744,7 +744,7 @@ L10:    Form1.Label16.Text = Form1.emailhandler
 
     ''' <summary>
     ''' Shows, for each file in today's diff subfolders, the package base name, worked out with the
-    ''' same 66-character prefix rule.
+    ''' same 63-character prefix rule.
     ''' </summary>
     Sub getsize()
         '-------get size of a file----------------
@@ -755,8 +755,8 @@ L10:    Form1.Label16.Text = Form1.emailhandler
                 Dim size As Long
                 size = Info.Length
                 Dim StringToCopy As String
-                ' The same 66-character path prefix is assumed here as in the backtrack loop.
-                StringToCopy = Right(f, Len(f) - 66)
+                ' The same 63-character path prefix is assumed here as in the backtrack loop.
+                StringToCopy = Right(f, Len(f) - 63)
                 MsgBox(Left(StringToCopy, Len(StringToCopy) - 4).ToString)
             Next
         Next
@@ -817,8 +817,8 @@ L10:    Form1.Label16.Text = Form1.emailhandler
                                 Continue For
                             End If
                             Dim StringToCopy As String
-                            ' This uses the same 66-character prefix rule as the backtrack loop.
-                            StringToCopy = Right(f, Len(f) - 66)
+                            ' This uses the same 63-character prefix rule as the backtrack loop.
+                            StringToCopy = Right(f, Len(f) - 63)
                             My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
                             Dim munggoso As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
                         End If
