@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds the program and its stand-ins, lays out the stand-in world, starts PostgreSQL, then
-#   bash run.sh test    runs every test (prints "N passed, N failed")
+#   bash run.sh test    runs every test (more arguments go to xunit.console, e.g. -class X) (prints "N passed, N failed")
 #   bash run.sh start   starts the program
 set -euo pipefail
 repo=$(cd "$(dirname "$0")" && pwd)
@@ -25,7 +25,7 @@ cd /
 if [ "$mode" = test ]; then
   runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
   set +e
-  mono "$runner" "$repo/tests/bin/Release/net48/WindowsApplication1.Tests.dll" -noshadow -parallel none | tee /tmp/test-run.log
+  mono "$runner" "$repo/tests/bin/Release/net48/WindowsApplication1.Tests.dll" -noshadow -parallel none "${@:2}" | tee /tmp/test-run.log
   rc=${PIPESTATUS[0]}
   set -e
   # xunit's summary "Total: T, Errors: E, Failed: F, Skipped: S" as "N passed, N failed"
