@@ -1,0 +1,97 @@
+' Job 2: the clock's nightly run, RunMacroNow, reached at a step's time through TextBox1.
+Public Class NightlyRunTests
+    ' The program runs from "/", where its C:\ paths lead; xunit starts each test in the bin folder.
+    Sub New()
+        Directory.SetCurrentDirectory("/")
+    End Sub
+
+    ' The four steps as the 3:58 preparation leaves them: all still to run, one minute apart.
+    Private Sub Prepared()
+        Dim boxes = {Main().TextBox2, Main().TextBox3, Main().TextBox4, Main().TextBox5}
+        For i = 0 To 3
+            boxes(i).Text = "4:0" & i & ":05 AM"
+            boxes(i).Enabled = True
+        Next
+    End Sub
+
+    ' The clock texts of t plus the given minutes, allowing the few seconds the code takes.
+    Private Function Around(t As DateTime, minutes As Integer) As String()
+        Return Enumerable.Range(0, 4).Select(Function(s) Format(t.AddMinutes(minutes).AddSeconds(s), "h:mm:ss tt")).ToArray()
+    End Function
+
+    <Fact>
+    Sub DownloadStepFetchesTheFeedsAndStartsTheDataManipulator()
+        ResetForm1()
+        Prepared()
+        Dim exe = Desktop & "MYSQL_Data_Feed/Data_Manipulator.exe"
+        Dim before = If(File.Exists(exe), File.ReadAllBytes(exe), Nothing)
+        Dim mark = LogMark()
+        Try
+            Main().TextBox1.Text = Main().TextBox2.Text
+            RunMacroNow()
+            Dim logged = LogAfter(mark, "Data_Manipulator.exe")
+            For Each script In {"PK", "SG1", "SGP04", "SGP1"}
+                Assert.Contains("WINSCP_Packages\" & script & ".txt", logged)
+            Next
+            Assert.Contains("MYSQL_Data_Feed\Data_Manipulator.exe", logged)
+            Assert.Equal(Global.WindowsApplication1.My.Resources.Data_Manipulator, File.ReadAllBytes(exe))
+            Assert.Equal("Download CSV Files", Main().ListView2.Items.Cast(Of ListViewItem).Single().SubItems(1).Text)
+            Assert.False(Main().TextBox2.Enabled)
+        Finally
+            If before Is Nothing Then File.Delete(exe) Else File.WriteAllBytes(exe, before)
+            ResetForm1()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub AStepWhoseToolStillRunsMovesToTheNextMinutes()
+        ResetForm1()
+        Prepared()
+        Main().TextBox2.Enabled = False
+        Main().TextBox3.Enabled = False
+        ' A native program named dtexec, as the append step looks for it.
+        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(dir)
+        File.Copy("/bin/sleep", Path.Combine(dir, "dtexec"))
+        Dim tool = Process.Start(New ProcessStartInfo(Path.Combine(dir, "dtexec"), "60") With {.UseShellExecute = False})
+        Try
+            Dim t = Now
+            Main().TextBox1.Text = Main().TextBox4.Text
+            RunMacroNow()
+            Assert.Contains(Main().TextBox4.Text, Around(t, 1))
+            Assert.Contains(Main().TextBox5.Text, Around(t, 2))
+            Assert.True(Main().TextBox4.Enabled)
+            Assert.Empty(Main().ListView2.Items)
+        Finally
+            tool.Kill()
+            tool.WaitForExit()
+            Directory.Delete(dir, True)
+            ResetForm1()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub AFailingStepMailsItsStageAndClosesTheProgram()
+        ResetForm1()
+        Dim form = Main()
+        form.Show()
+        Application.DoEvents()
+        form.Timer1.Enabled = False
+        Prepared()
+        form.xlpath3 = "C:\Users\quadario\Desktop\NoSuchFolder\Data_Manipulator"
+        Dim t = Now
+        Try
+            form.TextBox1.Text = form.TextBox2.Text
+            RunMacroNow()
+            Application.DoEvents()
+            Dim mails = MailsSince(t)
+            Dim failed = mails.FindIndex(Function(m) m.Contains("Subject: Error Notification!") AndAlso m.Contains("upon Full Refresh - Download CSV Files!"))
+            Dim closed = mails.FindIndex(Function(m) m.Contains("Subject: Application Closed"))
+            Assert.InRange(failed, 0, closed - 1)
+            Assert.Equal("3", form.Label16.Text)
+            Assert.True(form.IsDisposed)
+        Finally
+            ResetForm1()
+        End Try
+    End Sub
+End Class
