@@ -16,7 +16,7 @@ Module Module15
         For i = 1 To 100
             ' 100 is the number of characters in the salt
 
-            counter = objRandom.Next(0, allowableChars.Length - 1)
+            counter = objRandom.Next(0, allowableChars.Length)
 
             ' Use the random number to select a character from the string above
             strSalt = strSalt & allowableChars.Substring(counter, 1)

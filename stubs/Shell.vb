@@ -2,8 +2,6 @@
 ' for a path with a backslash or a space. Compiled into the app (root namespace WindowsApplication1),
 ' so the code's unqualified Shell(...) calls bind here before the imported Microsoft.VisualBasic.
 ' Finds the program as Windows does, maps the Windows path ("C:\a\b" -> "/a/b") and starts it.
-Imports System.Diagnostics
-Imports System.IO
 
 Public Module ShellStandIn
 
@@ -19,12 +17,12 @@ Public Module ShellStandIn
             If close < 0 Then close = line.Length
             program = MapPath(line.Substring(1, close - 1))
             If close < line.Length Then arguments = line.Substring(close + 1).Trim()
-            If Not File.Exists(program) Then program = Nothing
+            If Not IO.File.Exists(program) Then program = Nothing
         Else
             ' Otherwise the longest prefix, ending at a space or the end, that names an existing file.
             Dim cut As Integer = line.Length
             While cut > 0
-                If File.Exists(MapPath(line.Substring(0, cut))) Then
+                If IO.File.Exists(MapPath(line.Substring(0, cut))) Then
                     program = MapPath(line.Substring(0, cut))
                     arguments = line.Substring(cut).Trim()
                     Exit While
@@ -33,7 +31,7 @@ Public Module ShellStandIn
             End While
         End If
 
-        If program Is Nothing Then Throw New FileNotFoundException("File not found", PathName)
+        If program Is Nothing Then Throw New IO.FileNotFoundException("File not found", PathName)
 
         ' The window style has no meaning here; the arguments are passed on as they are.
         Dim started As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False})

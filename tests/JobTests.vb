@@ -1,6 +1,4 @@
 ' Jobs 7 to 14 of shared/JOBS.md, each from its button's Sub on input made here.
-Imports System.Security.Cryptography
-Imports System.Threading
 
 Public Class JobTests
     Implements IDisposable
@@ -78,7 +76,7 @@ Public Class JobTests
         ' Test013 walks ListView8 up to an empty name. It runs on a thread of its own (with that
         ' thread's Form1) so that a walk that never ends fails this test instead of hanging the run.
         Dim listView7 As ListView = Nothing
-        Dim walk As New Thread(Sub()
+        Dim walk As New Threading.Thread(Sub()
                                    CheckTimeStamp()
                                    File.AppendAllText(changed, "2,changed" & vbLf)
                                    listView7 = Main().ListView7
@@ -212,7 +210,7 @@ Public Class JobTests
         Dim folder = Feed & "diffs/012618/"
         Assert.False(Directory.Exists(folder), folder & " is the test's own")
         Directory.CreateDirectory(folder & "0101 AM")
-        Thread.Sleep(1100)
+        Threading.Thread.Sleep(1100)
         File.WriteAllText(folder & "tb_later.csv", "id")
         Try
             Dim shown = Answering(Sub() RunIncrementals(), "OK", "OK").Select(Function(s) s.Split("|"c)(1)).ToList()

@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ' Jobs 3 to 5: the refresh button (RefreshData) and Form2's password.
 Public Class RefreshDataTests

@@ -1,5 +1,4 @@
 ' The rules and branches that jobs 7 to 15 rest on.
-Imports System.Text.RegularExpressions
 
 Public Class RuleTests
     <Fact>

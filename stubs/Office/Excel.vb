@@ -1,12 +1,6 @@
 ' Stand-in for Microsoft.Office.Interop.Excel: only the members the code calls. A workbook keeps a grid
 ' of cells: Open reads a .csv into one sheet named after the file (as Excel does) or keeps any other
 ' file's bytes (macros never run); Save/SaveAs write the cells as CSV text, or the kept bytes.
-Imports System
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Linq
-Imports System.Text
-Imports Microsoft.VisualBasic
 
 Namespace Microsoft.Office.Interop.Excel
     Public Enum XlDirection : xlDown = -4121 : xlToLeft = -4159 : xlToRight = -4161 : xlUp = -4162 : End Enum

@@ -1,7 +1,5 @@
 ' Stand-in helper, no vendor API: maps the Windows paths and file:/// URLs that the code names onto
 ' this machine's layout (shared/DESIGN.md): drop the drive, backslashes to slashes.
-Imports System
-Imports System.IO
 
 Friend Module OfficePaths
     ' "C:\Users\a\b.csv" -> "/Users/a/b.csv"; "file:///E:/EETest/x.ods" -> "/EETest/x.ods"; others as they are.

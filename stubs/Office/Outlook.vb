@@ -1,11 +1,6 @@
 ' Stand-in for Microsoft.Office.Interop.Outlook: only the members the code calls. Save and Send each
 ' write the mail as a text file (To, CC, Subject, attachments, a blank line, the body) into the folder
 ' named by the appSettings key "OutlookMailFolder" of the program's .config (default /var/tmp/outlook-mail).
-Imports System
-Imports System.Collections.Generic
-Imports System.Configuration
-Imports System.IO
-Imports Microsoft.VisualBasic
 
 Namespace Microsoft.Office.Interop.Outlook
     Public Enum OlItemType : olMailItem = 0 : End Enum

@@ -1,11 +1,6 @@
 ' Stand-in for LibreOffice's com.sun.star.ServiceManager (UNO automation), reached by CreateObject by
 ' its ProgId and late binding: a new Calc document in memory; storeToURL writes the text of its cells
 ' (one line each) to the file that the URL names.
-Imports System
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Runtime.InteropServices
-Imports Microsoft.VisualBasic
 
 Namespace StarOffice
     <ProgId("com.sun.star.ServiceManager")>

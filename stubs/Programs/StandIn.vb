@@ -2,11 +2,6 @@
 ' DeleteDups.exe, sp_delete_duplicates(3).bat, the .application helpers, notepad.exe, cmd.exe and the
 ' embedded Data_Manipulator program): appends one line - time, the path it was started as, its
 ' arguments - to the file named by STANDIN_LOG (default /var/tmp/standin-programs.log), exits with 0.
-Imports System
-Imports System.Collections.Generic
-Imports System.IO
-Imports System.Text
-Imports System.Threading
 
 Module StandIn
     Function Main() As Integer

@@ -1,10 +1,5 @@
 ' Stand-in for SQL Server's System.Data.SqlClient (SqlConnection, SqlCommand, SqlDataReader): hands
 ' the code's T-SQL on to PostgreSQL through Npgsql, translating only the forms the code uses.
-Imports System.Collections.Generic
-Imports System.Configuration
-Imports System.Text
-Imports System.Text.RegularExpressions
-Imports Npgsql
 
 Namespace System.Data.SqlClient
 
