@@ -91,7 +91,7 @@ Public Class JobTests
             Main().ListView7.Items.Add(listed(0))
             Dim mark = LogMark()
             RunNow3()
-            Dim logged = LogAfter(mark, "sp_delete_duplicates.bat")
+            Dim logged = LogAfter(mark, "SSIS_Packages\sg_reserve_diff.dtsx", "sp_delete_duplicates.bat")
             Assert.Contains("SSIS_Packages\sg_reserve_diff.dtsx", logged)
             Assert.Contains("sp_delete_duplicates.bat", logged)
 
@@ -101,7 +101,7 @@ Public Class JobTests
             Main().ListView11.Items.Add("pk_product_diff")
             mark = LogMark()
             RunNow4()
-            logged = LogAfter(mark, "sp_delete_duplicates3.bat")
+            logged = LogAfter(mark, "SSIS_Packages\pk_product_diff.dtsx", "sp_delete_duplicates3.bat")
             Assert.Contains("SSIS_Packages\pk_product_diff.dtsx", logged)
             Assert.Contains("sp_delete_duplicates3.bat", logged)
 

@@ -29,7 +29,7 @@ Public Class NightlyRunTests
         Try
             Main().TextBox1.Text = Main().TextBox2.Text
             RunMacroNow()
-            Dim logged = LogAfter(mark, "Data_Manipulator.exe")
+            Dim logged = LogAfter(mark, "PK.txt", "SG1.txt", "SGP04.txt", "SGP1.txt", "Data_Manipulator.exe")
             For Each script In {"PK", "SG1", "SGP04", "SGP1"}
                 Assert.Contains("WINSCP_Packages\" & script & ".txt", logged)
             Next

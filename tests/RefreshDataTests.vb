@@ -59,7 +59,7 @@ Public Class RefreshDataTests
             Assert.Equal({"Full Refresh Start"}, Main().ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.SubItems(1).Text))
             Assert.Equal(17, Main().ListView9.Items.Count)
             Assert.All(Main().ListView9.Items.Cast(Of ListViewItem), Sub(r) Assert.True(IsNumeric(r.Text), r.Text))
-            Dim logged = LogAfter(mark, "DeleteDups.exe")
+            Dim logged = LogAfter(mark, "Full_dump_diffs.exe", "DeleteDups.exe")
             Assert.Contains("Full_dump_diffs.exe", logged)
             Assert.Contains("DeleteDups.exe", logged)
             Assert.True(password.IsDisposed)
@@ -101,7 +101,7 @@ Public Class RefreshDataTests
         Dim mark = LogMark()
         Try
             Answering(AddressOf RefreshData, "No", "PK")
-            Dim logged = LogAfter(mark, "ssis_pk_carrierdata.dtsx")
+            Dim logged = LogAfter(mark, "ssis_pk_powerbidata.dtsx", "ssis_pk_carrierdata.dtsx")
             Assert.Contains("WINSCP_Packages\PK.txt", logged)
             Assert.Contains("SSIS_Packages\ssis_pk_powerbidata.dtsx", logged)
             Assert.Contains("SSIS_Packages\ssis_pk_carrierdata.dtsx", logged)
@@ -138,7 +138,7 @@ Public Class RefreshDataTests
         Dim t = Now
         Try
             Answering(AddressOf RefreshData, "No", "diffs", "All")
-            Dim logged = LogAfter(mark, "pk_shipment_cancelled_diff.dtsx")
+            Dim logged = LogAfter(mark, "sg_reserve_diff.dtsx", "pk_shipment_cancelled_diff.dtsx")
             For Each loaded In names.Take(2)
                 Assert.Equal(File.ReadAllText(folder & loaded & ".csv"), File.ReadAllText(Feed & loaded & ".csv"))
                 Assert.Contains(loaded & ".dtsx", logged)

@@ -74,16 +74,16 @@ Module Support
     End Function
 
     ''' <summary>
-    ''' The lines that the stand-in programs logged after the mark, once they contain the expected
-    ''' text (or after ten seconds): the programs start apart from the program.
+    ''' The lines that the stand-in programs logged after the mark, once they contain every
+    ''' expected text (or after ten seconds): the programs start apart from the program.
     ''' </summary>
-    Function LogAfter(mark As Long, expected As String) As String
+    Function LogAfter(mark As Long, ParamArray expected() As String) As String
         Dim logged = ""
         For i = 1 To 100
             If File.Exists(ProgramsLog) Then
                 Dim all = File.ReadAllBytes(ProgramsLog)
                 logged = Text.Encoding.UTF8.GetString(all, CInt(mark), all.Length - CInt(mark))
-                If logged.Contains(expected) Then Exit For
+                If expected.All(Function(e) logged.Contains(e)) Then Exit For
             End If
             Threading.Thread.Sleep(100)
         Next
