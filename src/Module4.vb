@@ -379,9 +379,6 @@ CheckFg10:      wait2(5)
     End Sub
 
     ''' <summary>
-    ''' Writes "Started" to A1 of the log and saves, then closes that Excel instance.
-    ''' </summary>
-    ''' <summary>
     ''' Marks the per-server load named by Label12 as finished with a done file in the Stuffs
     ''' folder.
     ''' </summary>
@@ -389,6 +386,9 @@ CheckFg10:      wait2(5)
         File.WriteAllText(path & Form1.Label12.Text & "_done.txt", Format(Now, "M/d/yyyy h:mm:ss tt"))
     End Sub
 
+    ''' <summary>
+    ''' Writes "Started" to A1 of the log and saves, then closes that Excel instance.
+    ''' </summary>
     Public Sub DiffsBacktrackExemption_Intialized()
 
         Dim xlsApp As New Microsoft.Office.Interop.Excel.Application
