@@ -1,4 +1,4 @@
-' PostgreSQL for the tests of this branch: arranges and reads rows, values always as parameters.
+' PostgreSQL for the tests: arranges and reads rows, values always as parameters.
 
 Module Db
     ''' <summary>The 17 tables of ListView1 in their order, each with the column that Run123 counts.</summary>

@@ -1,4 +1,3 @@
-
 ' Jobs 3 to 5: the refresh button (RefreshData) and Form2's password.
 Public Class RefreshDataTests
     Private Const Feed As String = Desktop & "MYSQL_Data_Feed/"
