@@ -21,8 +21,7 @@ Module Module7
     End Function
 
     Public Sub RunFullDumpDiff()
-        Dim myprocess As New Process
-        myprocess = Process.Start("C:\Users\appuser\Desktop\Stuffs\Full_dump_diffs.exe", "")
+        Process.Start("C:\Users\appuser\Desktop\Stuffs\Full_dump_diffs.exe", "")
     End Sub
 End Module
 

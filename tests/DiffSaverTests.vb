@@ -1,9 +1,6 @@
 ' Job 6: the diff saver window, Form4.
 Public Class DiffSaverTests
-    ' The program runs from "/", where its C:\ paths lead; xunit starts each test in the bin folder.
-    Sub New()
-        Directory.SetCurrentDirectory("/")
-    End Sub
+    Inherits InLayout
 
     <Runtime.InteropServices.DllImport("libc")>
     Private Shared Function rmdir(path As String) As Integer
@@ -26,7 +23,6 @@ Public Class DiffSaverTests
 
     <Fact>
     Sub SavePassKeepsOnlyTheChangedDiffFile()
-        Dim feed = Desktop & "MYSQL_Data_Feed/"
         Dim changed = feed & "sg_reserve_diff.csv"
         Dim original = File.ReadAllBytes(changed)
         ' Timer1 saves at second 5 of minutes 1, 6, 11, ... and takes the checksums anew 2:35 before.

@@ -1,18 +1,7 @@
 ' Jobs 7 to 14 of shared/JOBS.md, each from its button's Sub on input made here.
 
 Public Class JobTests
-    Implements IDisposable
-    Const Feed As String = Desktop & "MYSQL_Data_Feed/"
-    ReadOnly cwd As String = Directory.GetCurrentDirectory()
-
-    ' The program runs from "/" (shared/DESIGN.md): its C:\ paths and the literal-name links resolve there.
-    Sub New()
-        Directory.SetCurrentDirectory("/")
-    End Sub
-
-    Sub Dispose() Implements IDisposable.Dispose
-        Directory.SetCurrentDirectory(cwd)
-    End Sub
+    Inherits InLayout
 
     Shared Function Texts(lv As ListView) As String()
         Return lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()

@@ -1,9 +1,6 @@
 ' Job 2: the clock's nightly run, RunMacroNow, reached at a step's time through TextBox1.
 Public Class NightlyRunTests
-    ' The program runs from "/", where its C:\ paths lead; xunit starts each test in the bin folder.
-    Sub New()
-        Directory.SetCurrentDirectory("/")
-    End Sub
+    Inherits InLayout
 
     ' The four steps as the 3:58 preparation leaves them: all still to run, one minute apart.
     Private Sub Prepared()
@@ -14,16 +11,11 @@ Public Class NightlyRunTests
         Next
     End Sub
 
-    ' The clock texts of t plus the given minutes, allowing the few seconds the code takes.
-    Private Function Around(t As DateTime, minutes As Integer) As String()
-        Return Enumerable.Range(0, 4).Select(Function(s) Format(t.AddMinutes(minutes).AddSeconds(s), "h:mm:ss tt")).ToArray()
-    End Function
-
     <Fact>
     Sub DownloadStepFetchesTheFeedsAndStartsTheDataManipulator()
         ResetForm1()
         Prepared()
-        Dim exe = Desktop & "MYSQL_Data_Feed/Data_Manipulator.exe"
+        Dim exe = Feed & "Data_Manipulator.exe"
         Dim before = If(File.Exists(exe), File.ReadAllBytes(exe), Nothing)
         Dim mark = LogMark()
         Try

@@ -1,19 +1,9 @@
 ' Jobs 3 to 5: the refresh button (RefreshData) and Form2's password.
 Public Class RefreshDataTests
-    Private Const Feed As String = Desktop & "MYSQL_Data_Feed/"
-
-    ' The program runs from "/", where its C:\ paths lead; xunit starts each test in the bin folder.
-    Sub New()
-        Directory.SetCurrentDirectory("/")
-    End Sub
+    Inherits InLayout
 
     Private Function Form2() As Form2
         Return Global.WindowsApplication1.My.MyProject.Forms.Form2
-    End Function
-
-    ' The clock texts of t plus the given minutes, allowing the few seconds the code takes.
-    Private Function Around(t As DateTime, minutes As Integer) As String()
-        Return Enumerable.Range(0, 4).Select(Function(s) Format(t.AddMinutes(minutes).AddSeconds(s), "h:mm:ss tt")).ToArray()
     End Function
 
     ' Deletes the log workbooks that Export wrote since the listing was taken.

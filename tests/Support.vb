@@ -5,6 +5,7 @@
 Module Support
     Public Const MailFolder As String = "/var/tmp/outlook-mail-tests"
     Public Const Desktop As String = "/Users/quadario/Desktop/"
+    Public Const Feed As String = Desktop & "MYSQL_Data_Feed/"
 
     ''' <summary>The program's Form1, as the modules reach it.</summary>
     Function Main() As Form1
@@ -49,6 +50,11 @@ Module Support
         Return seen
     End Function
 
+    ''' <summary>The clock texts of t plus the given minutes, allowing the few seconds the code takes.</summary>
+    Function Around(t As DateTime, minutes As Integer) As String()
+        Return Enumerable.Range(0, 4).Select(Function(s) Format(t.AddMinutes(minutes).AddSeconds(s), "h:mm:ss tt")).ToArray()
+    End Function
+
     Private Function Descendants(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
@@ -90,3 +96,13 @@ Module Support
         Return logged
     End Function
 End Module
+
+''' <summary>
+''' Tests of jobs that reach the layout: the program runs from "/", where its C:\ paths and the
+''' literal-name links lead, and xunit starts the tests in the bin folder.
+''' </summary>
+Public MustInherit Class InLayout
+    Sub New()
+        Directory.SetCurrentDirectory("/")
+    End Sub
+End Class
