@@ -9,9 +9,9 @@ Public Class Form2
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
 
-        ' Only an exact match runs the refresh; any other text shows an error, clears the box and
-        ' leaves the dialog open.
-        If TextBox1.Text = "P@ssw0rd" Then
+        ' Only a password whose Hash512 is the setting FullRefreshPasswordHash runs the refresh; any
+        ' other text shows an error, clears the box and leaves the dialog open.
+        If Hash512(TextBox1.Text) = Configuration.ConfigurationManager.AppSettings("FullRefreshPasswordHash") Then
 
             ' Anything other than Yes, including Cancel, which returns an empty string, sets
             ' Label6 to No.
@@ -28,44 +28,44 @@ Public Class Form2
             ' The hour is held as a string but compared as a number, so only hours 13 to 23 take
             ' this branch; noon falls to the Else.
             If var > 12 Then
-                ' When this check matches, every scheduled time uses the next hour, for example at
-                ' 14:59 the hour written is 14 - 12 + 1 = 3.
+                ' When this check matches, every scheduled time falls in the next hour, for example
+                ' at 14:59 the times start from 3:00 PM.
                 If Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                     Form1.TextBox2.Enabled = True
-                    Form1.TextBox2.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                    Form1.TextBox2.Text = Format(Now.AddMinutes(1), "h:mm:ss tt")
 
                     Form1.TextBox3.Enabled = True
                     ' TextBox2 to TextBox5 get offsets of 1, 9, 10 and 11 minutes from now, each
                     ' keeping the current seconds.
-                    Form1.TextBox3.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 9) & ":" & Format(Now, "ss tt")
+                    Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
 
                     Form1.TextBox4.Enabled = True
-                    Form1.TextBox4.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 10) & ":" & Format(Now, "ss tt")
+                    Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
 
                     Form1.TextBox5.Enabled = True
-                    Form1.TextBox5.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 11) & ":" & Format(Now, "ss tt")
+                    Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
                 Else
                     Form1.TextBox2.Enabled = True
                     Form1.TextBox2.Text = TimeOfDay.Hour - 12 & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
 
                     If Roundup2(Format(Now, "mm") + 2) = "00" Or Roundup2(Format(Now, "mm") + 2) = "01" Then
                         Form1.TextBox3.Enabled = True
-                        Form1.TextBox3.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 9) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
                     Else
                         Form1.TextBox3.Enabled = True
-                        Form1.TextBox3.Text = TimeOfDay.Hour - 12 & ":" & AddZero(Format(Now, "mm") + 9) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
                     End If
 
                     If Roundup2(Format(Now, "mm") + 3) = "00" Or Roundup2(Format(Now, "mm") + 3) = "01" Then
                         Form1.TextBox4.Enabled = True
-                        Form1.TextBox4.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 10) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
                         Form1.TextBox5.Enabled = True
-                        Form1.TextBox5.Text = TimeOfDay.Hour - 12 + 1 & ":" & Roundup2(Format(Now, "mm") + 11) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
                     Else
                         Form1.TextBox4.Enabled = True
-                        Form1.TextBox4.Text = TimeOfDay.Hour - 12 & ":" & AddZero(Format(Now, "mm") + 10) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
                         Form1.TextBox5.Enabled = True
-                        Form1.TextBox5.Text = TimeOfDay.Hour - 12 & ":" & AddZero(Format(Now, "mm") + 11) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
                     End If
 
 
@@ -74,26 +74,17 @@ Public Class Form2
             Else
                 If Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
 
-                    Dim ampm As String
-                    ' AM or PM is worked out from the next hour rather than read from the clock,
-                    ' so at 11:59 the times are marked PM.
-                    If TimeOfDay.Hour + 1 >= 12 Then
-                        ampm = "PM"
-                    Else
-                        ampm = "AM"
-                    End If
-
                     Form1.TextBox2.Enabled = True
-                    Form1.TextBox2.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & ampm
+                    Form1.TextBox2.Text = Format(Now.AddMinutes(1), "h:mm:ss tt")
 
                     Form1.TextBox3.Enabled = True
-                    Form1.TextBox3.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 9) & ":" & Format(Now, "ss") & " " & ampm
+                    Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
 
                     Form1.TextBox4.Enabled = True
-                    Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 10) & ":" & Format(Now, "ss") & " " & ampm
+                    Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
 
                     Form1.TextBox5.Enabled = True
-                    Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 11) & ":" & Format(Now, "ss") & " " & ampm
+                    Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
 
                 Else
 
@@ -102,23 +93,23 @@ Public Class Form2
                     Form1.TextBox2.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                     If Roundup2(Format(Now, "mm") + 2) = "00" Or Roundup2(Format(Now, "mm") + 2) = "01" Then
                         Form1.TextBox3.Enabled = True
-                        Form1.TextBox3.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 9) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
                     Else
                         Form1.TextBox3.Enabled = True
-                        Form1.TextBox3.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 9) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox3.Text = Format(Now.AddMinutes(9), "h:mm:ss tt")
                     End If
 
                     If Roundup2(Format(Now, "mm") + 3) = "00" Or Roundup2(Format(Now, "mm") + 3) = "01" Then
                         Form1.TextBox4.Enabled = True
-                        Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 10) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
                         Form1.TextBox5.Enabled = True
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 11) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
                     Else
                         Form1.TextBox4.Enabled = True
-                        Form1.TextBox4.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 10) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Format(Now.AddMinutes(10), "h:mm:ss tt")
 
                         Form1.TextBox5.Enabled = True
-                        Form1.TextBox5.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 11) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Format(Now.AddMinutes(11), "h:mm:ss tt")
                     End If
 
                 End If

@@ -98,6 +98,8 @@ Public Class Form4
                     ' folder runs its macros next to the CSVs just saved.
                     xlsWorkBook = xlsApp.Workbooks.Open(path + Format(Now, "MMddyy") + "\" + AddZero(Minus12(TimeOfDay.Hour)) + Format(Now, "mm tt") + "\" + "Column_Header_diff.xlsm") 'Finally macro is runned now before it was not..
 
+                    ' Excel locks an open workbook, so the copy is closed before it is deleted.
+                    xlsApp.Workbooks.Close()
                     My.Computer.FileSystem.DeleteFile(path + Format(Now, "MMddyy") + "\" + AddZero(Minus12(TimeOfDay.Hour)) + Format(Now, "mm tt") + "\" + "Column_Header_diff.xlsm") 'Delete newly created .xlsm file
 
                     xlsApp.DisplayAlerts = True

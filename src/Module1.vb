@@ -27,7 +27,8 @@ Module Module1
         For Each Item As ListViewItem In Form1.ListView7.Items
             Dim mycsv As String
             mycsv = Item.Text
-            If Item.Text = "" Then Exit Sub
+            ' A blank name ends the list, and the cleanup below still runs.
+            If Item.Text = "" Then Exit For
             ' FileInfo.Length throws if the CSV is missing; an empty CSV skips its package.
             Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo("C:\Users\svcetl\Desktop\MYSQL_Data_Feed\" + mycsv + ".csv")
             Dim fileSize As Long = fileInfo.Length
@@ -58,7 +59,7 @@ Module Module1
         For Each Item As ListViewItem In Form1.ListView11.Items
             Dim mycsv As String
             mycsv = Item.Text
-            If Item.Text = "" Then Exit Sub
+            If Item.Text = "" Then Exit For
             Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo("C:\Users\svcetl\Desktop\MYSQL_Data_Feed\" + mycsv + ".csv")
             Dim fileSize As Long = fileInfo.Length
             If fileSize = 0 Then Continue For

@@ -8,6 +8,8 @@ Imports System.Data.SqlClient
 Module Module11
     Dim SQLStr As String
     Dim errorvalue As Integer
+    ' The step that last failed, and how many times in a row it has.
+    Dim retriedstep, retries As Integer
     Dim ConnString As String
     ''' <summary>
     ''' This one connection is shared by every step of the stored-procedure chain. It must be closed
@@ -17,9 +19,9 @@ Module Module11
 
     Public Sub Run123()
 
-        ' With Resume Next, a failing statement (a missing table or column, or a failed open) is
-        ' skipped and the loop carries on. No error is reported.
-        On Error Resume Next
+        ' A failing statement (a missing table or column, or a failed open) ends the count and
+        ' goes to the caller, so no count goes missing unseen.
+        On Error GoTo 0
 
         Form1.ListView3.Items.Clear()
 
@@ -118,6 +120,8 @@ Module Module11
                 End While
             Else
             End If
+            reader.Close()
+            connection.Close()
 
         Next
 
@@ -154,6 +158,7 @@ Module Module11
         ' Opening a connection that is already open throws.
         ExecStoredProc2()
         errorvalue = 0
+        retriedstep = 0
         Exit Sub
 ErrHandler:
         ' The shared connection is closed before the retry because the retried step calls Open on
@@ -234,7 +239,7 @@ ErrHandler:
     ''' </summary>
     Public Sub Run1234()
 
-        On Error Resume Next
+        On Error GoTo 0
 
         Form1.ListView9.Items.Clear()
 
@@ -319,6 +324,8 @@ ErrHandler:
                 End While
             Else
             End If
+            reader.Close()
+            connection.Close()
 
         Next
 
@@ -328,10 +335,21 @@ ErrHandler:
 
     ''' <summary>
     ''' Retries the step whose number is in errorvalue by calling that step again, which carries on
-    ''' down the chain from there. There is no retry count: a step that keeps failing is re-run
-    ''' until it succeeds, and each retry adds a stack frame.
+    ''' down the chain from there. A step is retried three times in a row at most; after that the
+    ''' chain stops and the stored-procedure error is mailed.
     ''' </summary>
     Public Sub ErrorHandler()
+        If errorvalue <> retriedstep Then
+            retriedstep = errorvalue
+            retries = 0
+        End If
+        retries = retries + 1
+        If retries > 3 Then
+            retriedstep = 0
+            Form1.Label16.Text = 13
+            SendErrorEmail()
+            Exit Sub
+        End If
         Select Case errorvalue
             Case 1
                 ExecStoredProc()
@@ -621,6 +639,7 @@ ErrHandler:
 )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = OFF, ALLOW_PAGE_LOCKS = OFF);"
             command.CommandTimeout = 0
             command.ExecuteNonQuery()
+            connection.Close()
 
         Catch ex As Exception
             Form1.Label16.Text = "CreateIndex Error"
@@ -660,6 +679,7 @@ ErrHandler:
 )WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = OFF, ALLOW_PAGE_LOCKS = OFF);"
             command.CommandTimeout = 0
             command.ExecuteNonQuery()
+            connection.Close()
         Catch ex As Exception
             Form1.Label16.Text = "CreateIndex2 Error"
             setEmailSend("Application Error", "An error occured at " & Now & " " & ex.Message & ", restarting application.",
@@ -684,6 +704,7 @@ ErrHandler:
             command.CommandText = "DROP INDEX [ix_powerbidata_status] ON [dbo].[powerbidata];"
             command.CommandTimeout = 0
             command.ExecuteNonQuery()
+            connection.Close()
         Catch ex As Exception
             Form1.Label16.Text = "DropIndex Error"
             setEmailSend("Application Error", "An error occured at " & Now & " " & ex.Message & ", restarting application.",
@@ -707,6 +728,7 @@ ErrHandler:
             command.CommandText = "DROP INDEX [ix_carrierdata_status] ON [dbo].[carrierdata];"
             command.CommandTimeout = 0
             command.ExecuteNonQuery()
+            connection.Close()
         Catch ex As Exception
             Form1.Label16.Text = "DropIndex2 Error"
             setEmailSend("Application Error", "An error occured at " & Now & " " & ex.Message & ", restarting application.",
@@ -772,6 +794,8 @@ ErrHandler:
 
 
         End If
+        reader.Close()
+        connection.Close()
 
     End Sub
 
@@ -799,6 +823,8 @@ ErrHandler:
 
 
         End If
+        reader.Close()
+        connection.Close()
 
     End Sub
 
@@ -818,6 +844,7 @@ ErrHandler:
             command.CommandText = "Truncate Table dbo.powerbidata;"
             command.CommandTimeout = 0
             command.ExecuteNonQuery()
+            connection.Close()
 
         Catch ex As Exception
             Form1.Label16.Text = "TruncateTable Error"

@@ -15,9 +15,9 @@ Module Module13
 
         Dim newval8 As Integer = 0
 
-        ' The walk stops at the first empty name in ListView8. ListView6 is read at the same
-        ' index, so both lists must stay aligned.
-        Do Until Form1.ListView8.Items(newval8).Text = ""
+        ' The walk stops at the first empty name in ListView8 or past its last item. ListView6 is
+        ' read at the same index, so both lists must stay aligned.
+        Do Until newval8 >= Form1.ListView8.Items.Count OrElse Form1.ListView8.Items(newval8).Text = ""
 
 
             Dim sampl As FileInfo

@@ -19,7 +19,7 @@ Module Module2
     Private errorcodedefinition As String
 
     ''' <summary>
-    ''' Builds one Outlook mail item. sTo and sCC take semicolon-separated addresses, and an empty
+    ''' Builds and sends one Outlook mail item. sTo and sCC take semicolon-separated addresses, and an empty
     ''' sFilename skips the attachment.
     ''' </summary>
     Public Sub setEmailSend(ByVal sSubject As String, ByVal sBody As String, _
@@ -58,8 +58,8 @@ Module Module2
 
         End If
 
-        'save the mail item
-        outlookMailItem.Save()
+        'send the mail item
+        outlookMailItem.Send()
     End Sub
 
     ''' <summary>

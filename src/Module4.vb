@@ -326,13 +326,13 @@ CheckFg10:      wait2(5)
                                     Else
                                         ' Substring match, so the choice must be spelled as
                                         ' listed. Files for other feeds are passed over, not
-                                        ' loaded.
-                                        If foundFile.Contains(dpInitiator) Then
+                                        ' loaded, and an empty choice loads none.
+                                        If dpInitiator <> "" AndAlso foundFile.Contains(dpInitiator) Then
 
-                                            ' The copy is named exactly as the typed choice, with
-                                            ' no extension, and each matching file overwrites the
-                                            ' previous one before its package runs.
-                                            My.Computer.FileSystem.CopyFile(foundFile, "C:\Users\opsoperator\Desktop\MYSQL_Data_Feed\" & dpInitiator, True)
+                                            ' The copy keeps the diff file's own name, and each
+                                            ' matching file overwrites the previous one before its
+                                            ' package runs.
+                                            My.Computer.FileSystem.CopyFile(foundFile, "C:\Users\opsoperator\Desktop\MYSQL_Data_Feed\" & IO.Path.GetFileName(foundFile), True)
 
                                             Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f ""C:\Users\opsoperator\Desktop\SSIS_Packages\" & dpInitiator & ".dtsx"" ", vbNormalFocus)
                                         End If
@@ -520,25 +520,25 @@ Err_Handler:
         Dim strFile1 As Integer = xlsWorkSheet.UsedRange.Rows.Count
 
         'Remove quotes
-        xlsWorkSheet("A:A").TextToColumns(Destination:=xlsWorkSheet("A:A"), DataType:=Excel.XlTextParsingType.xlDelimited, FieldInfo:={1, 1}, TextQualifier:=Excel.XlTextQualifier.xlTextQualifierNone, TrailingMinusNumbers:=True)
+        xlsWorkSheet.Range("A:A").TextToColumns(Destination:=xlsWorkSheet.Range("A:A"), DataType:=Excel.XlTextParsingType.xlDelimited, FieldInfo:={1, 1}, TextQualifier:=Excel.XlTextQualifier.xlTextQualifierNone, TrailingMinusNumbers:=True)
         'Remove Commas
-        xlsWorkSheet("A:I").Replace(",", "/")
-        xlsWorkSheet("K:L").Replace(",", "/")
-        xlsWorkSheet("P:S").Replace(",", "/")
-        xlsWorkSheet("U:X").Replace(",", "/")
-        xlsWorkSheet("Z:AC").Replace(",", "/")
-        xlsWorkSheet("AE:AQ").Replace(",", "/")
-        xlsWorkSheet("AR:BD").Replace(",", "/")
-        xlsWorkSheet("BS:BV").Replace(",", "/")
+        xlsWorkSheet.Range("A:I").Replace(",", "/")
+        xlsWorkSheet.Range("K:L").Replace(",", "/")
+        xlsWorkSheet.Range("P:S").Replace(",", "/")
+        xlsWorkSheet.Range("U:X").Replace(",", "/")
+        xlsWorkSheet.Range("Z:AC").Replace(",", "/")
+        xlsWorkSheet.Range("AE:AQ").Replace(",", "/")
+        xlsWorkSheet.Range("AR:BD").Replace(",", "/")
+        xlsWorkSheet.Range("BS:BV").Replace(",", "/")
         'Replace Hypen withe backslash to code recognize as date
-        xlsWorkSheet("A:I").Replace("-", "/")
-        xlsWorkSheet("K:L").Replace("-", "/")
-        xlsWorkSheet("P:S").Replace("-", "/")
-        xlsWorkSheet("U:X").Replace("-", "/")
-        xlsWorkSheet("Z:AC").Replace("-", "/")
-        xlsWorkSheet("AE:AQ").Replace("-", "/")
-        xlsWorkSheet("AR:BD").Replace("-", "/")
-        xlsWorkSheet("BS:BV").Replace("-", "/")
+        xlsWorkSheet.Range("A:I").Replace("-", "/")
+        xlsWorkSheet.Range("K:L").Replace("-", "/")
+        xlsWorkSheet.Range("P:S").Replace("-", "/")
+        xlsWorkSheet.Range("U:X").Replace("-", "/")
+        xlsWorkSheet.Range("Z:AC").Replace("-", "/")
+        xlsWorkSheet.Range("AE:AQ").Replace("-", "/")
+        xlsWorkSheet.Range("AR:BD").Replace("-", "/")
+        xlsWorkSheet.Range("BS:BV").Replace("-", "/")
 
         ' Row 1 is the header. The row count comes from UsedRange, taken before the replacements.
         For r = 2 To strFile1

@@ -37,7 +37,7 @@ Module Module5
     On Error Resume Next
     Dim myinfo = New ProcessStartInfo("cmd.exe")
     myinfo.WindowStyle = ProcessWindowStyle.Hidden
-    Process.Start(myinfo)
+    Dim console As Process = Process.Start(myinfo)
     Dim path As String = "C:\Users\quadario\Desktop\MYSQL_Data_Feed\"
 
     Dim skExcelApp As New Excel.Application
@@ -47,8 +47,8 @@ Module Module5
 
     skExcelApp.DisplayAlerts = True
 
-    ' This kills every process named cmd, not only the one started above.
-    Dim proclist As Process() = Process.GetProcessesByName("cmd")
+    ' This kills only the console started above.
+    Dim proclist As Process() = {console}
     For Each target As Process In proclist
       target.Kill()
       target.Close()

@@ -131,10 +131,10 @@ Module Module6
             ' seconds and AM/PM included.
             Form1.emailhandler = 3
 
-            ' Only the minute fields of undang and sugod are subtracted. For example, 4:05 minus
-            ' 4:01 gives 4, which skips the download but still marks the step done by disabling
-            ' TextBox2.
-            If Minute(CDate(Form1.undang)) - Minute(CDate(Form1.sugod)) > 2 And Form1.undang <> "" Then
+            ' Only the minute fields of undang and sugod are subtracted, once undang is set. For
+            ' example, 4:05 minus 4:01 gives 4, which skips the download but still marks the step
+            ' done by disabling TextBox2.
+            If Form1.undang <> "" AndAlso Minute(CDate(Form1.undang)) - Minute(CDate(Form1.sugod)) > 2 Then
 
                 Form1.TextBox2.Enabled = False
                 Exit Sub
@@ -230,15 +230,15 @@ WAIT_WINSCP:
                     If Roundup2(Format(Now, "mm") + 1) = 58 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 59 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":01:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":01:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 60 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
@@ -248,9 +248,9 @@ WAIT_WINSCP:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 3) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 3) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox3.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                         If Roundup2(Format(Now, "mm") + 2) = "00" Or Roundup2(Format(Now, "mm") + 2) = "01" Then
@@ -276,6 +276,7 @@ WAIT_WINSCP:
         ElseIf Form1.TextBox1.Text = Form1.TextBox3.Text Then
             ' This is the exact-time route. It has the same wait and reschedule as above but no
             ' second-5 gate.
+            Form1.emailhandler = 4
             Dim p() As Process = Process.GetProcessesByName("winscp")
             Dim s() As Process = Nothing
             If p.Count = 0 Then s = Process.GetProcessesByName(aaaaa)
@@ -319,15 +320,15 @@ WAIT_WINSCP:
                     If Roundup2(Format(Now, "mm") + 1) = 58 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 59 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":01:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":01:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 60 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
@@ -337,9 +338,9 @@ WAIT_WINSCP:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox3.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 3) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox3.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 3) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox3.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                         If Roundup2(Format(Now, "mm") + 2) = "00" Or Roundup2(Format(Now, "mm") + 2) = "01" Then
@@ -391,8 +392,8 @@ WAIT_WINSCP:
                     If Roundup2(Format(Now, "mm") + 1) = 59 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 60 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
@@ -401,8 +402,8 @@ WAIT_WINSCP:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox4.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                         Form1.TextBox5.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 2) & ":" & Format(Now, "ss tt")
@@ -420,6 +421,7 @@ WAIT_WINSCP:
         ElseIf Form1.TextBox1.Text = Form1.TextBox4.Text Then
 
             ' Exact-time route for the append step, with the same dtexec wait.
+            Form1.emailhandler = 5
             Dim p0() As Process = Process.GetProcessesByName("dtexec")
             If p0.Count > 0 Then
                 Dim HourString As String = TimeOfDay.Hour
@@ -445,8 +447,8 @@ WAIT_WINSCP:
                     If Roundup2(Format(Now, "mm") + 1) = 59 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = (Add12(Minus12(TimeOfDay.Hour)) + 1) & ":00:" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":00:" & Format(Now, "ss") & " " & VAL
                     ElseIf Roundup2(Format(Now, "mm") + 1) = 60 Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
@@ -455,8 +457,8 @@ WAIT_WINSCP:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox4.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox4.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 2) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox4.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                         Form1.TextBox5.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 2) & ":" & Format(Now, "ss tt")
@@ -502,7 +504,7 @@ WAIT_WINSCP:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox5.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                     End If
@@ -607,6 +609,7 @@ BATCH_CMD:
             End If
         ElseIf Form1.TextBox1.Text = Form1.TextBox5.Text Then
             ' Exact-time route for the backtrack step, with the same process wait.
+            Form1.emailhandler = 6
             Dim p1() As Process = Process.GetProcessesByName(Form1.bbbbb)
             Dim s() As Process = Nothing
             If p1.Count = 0 Then s = Process.GetProcessesByName("dtexec")
@@ -630,7 +633,7 @@ BATCH_CMD:
                     ElseIf Roundup2(Format(Now, "mm") + 1) = "00" Or Roundup2(Format(Now, "mm") + 1) = "01" Then
                         Dim VAL As String
                         If TimeOfDay.Hour + 1 < 12 Then VAL = "AM" Else VAL = "PM"
-                        Form1.TextBox5.Text = TimeOfDay.Hour + 1 & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
+                        Form1.TextBox5.Text = Add12(Minus12(TimeOfDay.Hour + 1)) & ":" & Roundup2(Format(Now, "mm") + 1) & ":" & Format(Now, "ss") & " " & VAL
                     Else
                         Form1.TextBox5.Text = Add12(TimeOfDay.Hour) & ":" & AddZero(Format(Now, "mm") + 1) & ":" & Format(Now, "ss tt")
                     End If

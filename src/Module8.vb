@@ -19,8 +19,9 @@ Module Module8
         sheet = doc.Sheets.getByIndex(0) 'sheet
         cell = sheet.getCellRangeByName("A1") 'cell
         cell.String = "MyTest"
-        ' RGB packs the three channels into the single integer CellBackColor expects.
-        color = RGB(255, 125, 50)
+        ' RGB packs red into the low byte, but CellBackColor takes red in the high byte, so the
+        ' channels are given in reverse to get red 255, green 125, blue 50.
+        color = RGB(50, 125, 255)
         cell.CellBackColor = color
 
         doc.storetoURL("file:///E:/EETest/vbtest.ods", dummy)

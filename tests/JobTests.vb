@@ -62,22 +62,22 @@ Public Class JobTests
     Sub Job9_OnlyTheChangedDiffIsListedAndLoadedThenDeduplicated()
         ResetForm1()
         Dim changed = Feed & "sg_reserve_diff.csv", kept = File.ReadAllBytes(changed)
-        ' Test013 walks ListView8 up to an empty name. It runs on a thread of its own (with that
-        ' thread's Form1) so that a walk that never ends fails this test instead of hanging the run.
+        ' Test013 walks ListView8 up to an empty name or its end, here with no empty name.
         Dim listView7 As ListView = Nothing
-        Dim walk As New Threading.Thread(Sub()
-                                   CheckTimeStamp()
-                                   File.AppendAllText(changed, "2,changed" & vbLf)
-                                   listView7 = Main().ListView7
-                                   Test013()
-                               End Sub) With {.IsBackground = True}
         Try
-            walk.Start()
-            Dim returned = walk.Join(10000)
+            Dim returned = Within(10, Sub()
+                                          Main().ListView8.Items.RemoveAt(Main().ListView8.Items.Count - 1)
+                                          CheckTimeStamp()
+                                          File.AppendAllText(changed, "2,changed" & vbLf)
+                                          listView7 = Main().ListView7
+                                          Test013()
+                                      End Sub).Ended
             Dim listed = Texts(listView7)
             Assert.Equal({"sg_reserve_diff"}, listed)
 
+            ' A blank row after the listed name still leaves the clean-up batch to run.
             Main().ListView7.Items.Add(listed(0))
+            Main().ListView7.Items.Add("")
             Dim mark = LogMark()
             RunNow3()
             Dim logged = LogAfter(mark, "SSIS_Packages\sg_reserve_diff.dtsx", "sp_delete_duplicates.bat")
@@ -88,6 +88,7 @@ Public Class JobTests
             Assert.Equal(Texts(Main().ListView10).Select(Function(n) Sha256Hex(Feed & n & ".csv")), Texts(Main().ListView12).Select(Function(h) h.Replace("-", "")))
 
             Main().ListView11.Items.Add("pk_product_diff")
+            Main().ListView11.Items.Add("")
             mark = LogMark()
             RunNow4()
             logged = LogAfter(mark, "SSIS_Packages\pk_product_diff.dtsx", "sp_delete_duplicates3.bat")
@@ -136,6 +137,15 @@ Public Class JobTests
 
             CreateExcel()
             CopyHeaders()
+            ' On the comparison path CopyHeaders ends the console it started, and no other.
+            Main().TextBox4.Enabled = False
+            Dim console = Running("cmd")
+            Try
+                CopyHeaders()
+                Assert.False(console.HasExited, "another console was ended")
+            Finally
+                Ended(console)
+            End Try
             pk_product()
             CheckSG()
             Assert.False(File.Exists(Desktop & "Stuffs/Checker/Column_Header_diff.xlsm"))

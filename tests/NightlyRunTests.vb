@@ -18,6 +18,8 @@ Public Class NightlyRunTests
         Dim exe = Feed & "Data_Manipulator.exe"
         Dim before = If(File.Exists(exe), File.ReadAllBytes(exe), Nothing)
         Dim mark = LogMark()
+        ' The stored end time is still empty, as on the first night after the start.
+        Main().undang = ""
         Try
             Main().TextBox1.Text = Main().TextBox2.Text
             RunMacroNow()
@@ -42,10 +44,7 @@ Public Class NightlyRunTests
         Main().TextBox2.Enabled = False
         Main().TextBox3.Enabled = False
         ' A native program named dtexec, as the append step looks for it.
-        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(dir)
-        File.Copy("/bin/sleep", Path.Combine(dir, "dtexec"))
-        Dim tool = Process.Start(New ProcessStartInfo(Path.Combine(dir, "dtexec"), "60") With {.UseShellExecute = False})
+        Dim tool = Running("dtexec")
         Try
             Dim t = Now
             Main().TextBox1.Text = Main().TextBox4.Text
@@ -58,9 +57,7 @@ Public Class NightlyRunTests
             Assert.True(Main().TextBox4.Enabled)
             Assert.Empty(Main().ListView2.Items)
         Finally
-            tool.Kill()
-            tool.WaitForExit()
-            Directory.Delete(dir, True)
+            Ended(tool)
             ResetForm1()
         End Try
     End Sub

@@ -40,9 +40,7 @@ Public Class RefreshDataTests
             Dim offsets = {1, 9, 10, 11}
             For i = 0 To 3
                 Assert.True(boxes(i).Enabled)
-                ' Form2 carries a time into the next hour only near minute 0, so the times are
-                ' checked away from the hour's end.
-                If Minute(t) >= 1 AndAlso Minute(t) <= 48 Then Assert.Contains(boxes(i).Text, Around(t, offsets(i)))
+                Assert.Contains(boxes(i).Text, Around(t, offsets(i)))
             Next
             Assert.Contains("Earlier row", File.ReadAllText(Directory.GetFiles(Desktop & "Logs").Except(logs).Single()))
             Assert.Equal({"Full Refresh Start"}, Main().ListView2.Items.Cast(Of ListViewItem).Select(Function(r) r.SubItems(1).Text))
@@ -140,6 +138,11 @@ Public Class RefreshDataTests
             Assert.False(File.Exists(folder & "Column_Header_diff.xlsm"))
             Assert.Contains(MailsSince(t), Function(m) m.Contains("Subject: Error Notification!") AndAlso m.Contains("upon Diff Backtrack!"))
             Assert.Equal("20", Main().Label16.Text)
+
+            ' One diff by name is copied under its own file name, which its package reads.
+            restore(0)()
+            Answering(AddressOf RefreshData, "No", "diffs", "sg_reserve_diff")
+            Assert.Equal(File.ReadAllText(folder & "sg_reserve_diff.csv"), File.ReadAllText(Feed & "sg_reserve_diff.csv"))
         Finally
             restore.ForEach(Sub(r) r())
             Directory.Delete(If(dayExisted, folder, day), True)

@@ -11,6 +11,14 @@ Public Class RuleTests
         Try
             Run123()
             Assert.Equal(Counted.Select(Function(t) CountOf(t).ToString()), Main().ListView3.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+
+            ' A table that is not there stops the count with its error, instead of a silent gap.
+            Dim run = Within(10, Sub()
+                                     Main().ListView1.Items.Insert(0, New ListViewItem({"ssis_gone", "append_gone", "tb_gone", "tb_gone"}))
+                                     Run123()
+                                 End Sub)
+            Assert.True(run.Ended, "Run123 did not return")
+            Assert.Contains("tb_gone", run.Thrown?.Message)
         Finally
             Exec("DELETE FROM dbo.powerbidata WHERE status = @p0", "tb-run123")
             Exec("DELETE FROM dbo.podata WHERE po_nbr = @p0", "tb-run123")
@@ -32,6 +40,16 @@ Public Class RuleTests
             Assert.Equal(2, Scalar("SELECT last_value FROM dbo.tb_fail_once"))
             Assert.Equal(1, Scalar("SELECT count(*) FROM dbo.uat_powerbidata WHERE po_nbr = @p0", "tb-retry"))
             Assert.Equal(1, Scalar("SELECT count(*) FROM dbo.unique_shipments_driverstatus WHERE order_number = @p0", "tb-retry"))
+
+            ' A step that keeps failing is tried four times in all; then the chain stops and mails.
+            Exec("CREATE OR REPLACE PROCEDURE dbo.sp_delete_duplicates3() LANGUAGE plpgsql AS $$ BEGIN
+                    PERFORM nextval('dbo.tb_fail_once'); RAISE EXCEPTION 'always fails'; END $$")
+            Exec("INSERT INTO dbo.unique_shipments_driverstatus (order_number) VALUES (@p0)", "tb-retry")
+            Dim t = Now
+            Assert.True(Within(20, AddressOf ExecStoredProc).Ended, "the chain retried without end")
+            Assert.Equal(6, Scalar("SELECT last_value FROM dbo.tb_fail_once"))
+            Assert.Equal(2, Scalar("SELECT count(*) FROM dbo.unique_shipments_driverstatus WHERE order_number = @p0", "tb-retry"))
+            Assert.Contains(MailsSince(t), Function(m) m.Contains("upon executing stored proc! Restarting application."))
         Finally
             Dim schema = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/schema.sql"))
             Exec(Regex.Match(schema, "CREATE OR REPLACE PROCEDURE dbo\.sp_delete_duplicates3\(\)[^;]*;").Value)

@@ -50,6 +50,40 @@ Module Support
         Return seen
     End Function
 
+    ''' <summary>
+    ''' Runs the action on a thread of its own (with that thread's Form1), so that a call that never
+    ''' returns fails its test instead of hanging the run; says whether it ended in time, and its error.
+    ''' </summary>
+    Function Within(seconds As Integer, action As Action) As (Ended As Boolean, Thrown As Exception)
+        Dim thrown As Exception = Nothing
+        Dim t As New Threading.Thread(Sub()
+                                          Try
+                                              action()
+                                          Catch ex As Exception
+                                              thrown = ex
+                                          End Try
+                                      End Sub, 256 * 1024 * 1024) With {.IsBackground = True}
+        t.Start()
+        Dim ended = t.Join(seconds * 1000)
+        Return (ended, thrown)
+    End Function
+
+    ''' <summary>A native program of the given name (sleep under that name), running for a minute.</summary>
+    Function Running(name As String) As Process
+        Dim dir = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(dir)
+        File.Copy("/bin/sleep", Path.Combine(dir, name))
+        Return Process.Start(New ProcessStartInfo(Path.Combine(dir, name), "60") With {.UseShellExecute = False})
+    End Function
+
+    ''' <summary>Ends a program that Running started and removes its folder.</summary>
+    Sub Ended(p As Process)
+        Dim dir = Path.GetDirectoryName(p.StartInfo.FileName)
+        If Not p.HasExited Then p.Kill()
+        p.WaitForExit()
+        Directory.Delete(dir, True)
+    End Sub
+
     ''' <summary>The clock texts of t plus the given minutes, allowing the few seconds the code takes.</summary>
     Function Around(t As DateTime, minutes As Integer) As String()
         Return Enumerable.Range(0, 4).Select(Function(s) Format(t.AddMinutes(minutes).AddSeconds(s), "h:mm:ss tt")).ToArray()

@@ -162,13 +162,6 @@ Namespace Microsoft.Office.Interop.Excel
             Return New Range(Me, r(0), c(0), r(1), c(1))
         End Function
 
-        ' ws("A:A") is ws.Range("A:A").
-        Default Public ReadOnly Property Item(Address As String) As Range
-            Get
-                Return Range(Address)
-            End Get
-        End Property
-
         Friend Function GetCell(r As Integer, c As Integer) As Object
             Return If(r > Grid.Count OrElse c > Grid(r - 1).Count, Nothing, Grid(r - 1)(c - 1))
         End Function

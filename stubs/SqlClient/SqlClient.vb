@@ -115,8 +115,7 @@ Namespace System.Data.SqlClient
     End Class
 
     Public Class SqlDataReader
-        ' The rows are read at once and the PostgreSQL connection given back, since the code never
-        ' closes its readers.
+        ' The rows are read at once and the PostgreSQL connection given back.
         Private ReadOnly _names As New List(Of String)
         Private ReadOnly _rows As New List(Of Object())
         Private _at As Integer = -1
@@ -137,6 +136,10 @@ Namespace System.Data.SqlClient
                 Return _rows.Count > 0
             End Get
         End Property
+
+        ' The rows were read at once and the PostgreSQL connection is already given back.
+        Public Sub Close()
+        End Sub
 
         Public Function Read() As Boolean
             If _at < _rows.Count Then _at += 1
