@@ -1,4 +1,4 @@
-' Job 6: the diff saver window, Form4.
+' The diff saver window, Form4.
 Public Class DiffSaverTests
     Inherits InLayout
 

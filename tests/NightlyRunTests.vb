@@ -1,4 +1,4 @@
-' Job 2: the clock's nightly run, RunMacroNow, reached at a step's time through TextBox1.
+' The clock's nightly run, RunMacroNow, reached at a step's time through TextBox1.
 Public Class NightlyRunTests
     Inherits InLayout
 

@@ -1,4 +1,4 @@
-' Jobs 3 to 5: the refresh button (RefreshData) and Form2's password.
+' The refresh button (RefreshData) and Form2's password.
 Public Class RefreshDataTests
     Inherits InLayout
 

@@ -1,4 +1,4 @@
-' The rules and branches that jobs 7 to 15 rest on.
+' The rules and branches that the buttons and the helper calls rest on.
 
 Public Class RuleTests
     <Fact>

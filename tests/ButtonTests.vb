@@ -1,6 +1,6 @@
-' Jobs 7 to 14 of shared/JOBS.md, each from its button's Sub on input made here.
+' Form1's buttons, each from its Sub on input made here.
 
-Public Class JobTests
+Public Class ButtonTests
     Inherits InLayout
 
     Shared Function Texts(lv As ListView) As String()
@@ -17,17 +17,17 @@ Public Class JobTests
     End Function
 
     <Fact>
-    Sub Job7_SummaryMailGivesEachTablesNewCountOldCountAndRowsMore()
+    Sub SummaryMailGivesEachTablesNewCountOldCountAndRowsMore()
         ResetForm1()
         Try
             ' Old counts differ from table to table, and so do the rows added after them.
             For i = 0 To 16
-                AddRows(Counted(i), 17 - i, "tb-job7")
+                AddRows(Counted(i), 17 - i, "tb-summary")
             Next
             Run1234()
             Dim before = Counted.Select(AddressOf CountOf).ToArray()
             For i = 0 To 16
-                AddRows(Counted(i), i + 1, "tb-job7")
+                AddRows(Counted(i), i + 1, "tb-summary")
             Next
             Dim t = Now
             SendEmail()
@@ -37,13 +37,13 @@ Public Class JobTests
             Next
         Finally
             For Each t In Counted
-                RemoveRows(t, "tb-job7")
+                RemoveRows(t, "tb-summary")
             Next
         End Try
     End Sub
 
     <Fact>
-    Sub Job8_ConnectionLostMailAndClosingMail()
+    Sub ConnectionLostMailAndClosingMail()
         ResetForm1()
         Dim t = Now
         SendEmail2()
@@ -59,7 +59,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job9_OnlyTheChangedDiffIsListedAndLoadedThenDeduplicated()
+    Sub OnlyTheChangedDiffIsListedAndLoadedThenDeduplicated()
         ResetForm1()
         Dim changed = Feed & "sg_reserve_diff.csv", kept = File.ReadAllBytes(changed)
         ' Test013 walks ListView8 up to an empty name or its end, here with no empty name.
@@ -102,7 +102,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job10_GetrowsListsEachCsvsLastRow()
+    Sub GetrowsListsEachCsvsLastRow()
         ResetForm1()
         Dim product = Feed & "product.csv", kept = File.ReadAllBytes(product)
         File.WriteAllText(product, "id,name" & vbLf & String.Concat(Enumerable.Range(1, 6).Select(Function(i) $"{i},p{i}" & vbLf)))
@@ -116,7 +116,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job11_DataManipulatorCleansTheCsvAndTheWorkbookHelpersLeaveTheirWorkbooks()
+    Sub DataManipulatorCleansTheCsvAndTheWorkbookHelpersLeaveTheirWorkbooks()
         ResetForm1()
         Dim csv = Feed & "pk_powerbidata.csv", kept = File.ReadAllBytes(csv)
         Dim books = {Feed & "Column_Header.xlsm", Feed & "pk_prod.xlsm", Desktop & "Stuffs/Column_Header_diff.xlsm"}
@@ -156,7 +156,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job12_RunofficeStoresMyTest()
+    Sub RunofficeStoresMyTest()
         Const ods As String = "/EETest/vbtest.ods"
         Dim kept = If(File.Exists(ods), File.ReadAllBytes(ods), Nothing)
         File.Delete(ods)
@@ -169,7 +169,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job13_DTUScalingAndClearMemoryStartTheirApplications()
+    Sub DTUScalingAndClearMemoryStartTheirApplications()
         ResetForm1()
         Dim mark = LogMark()
         DTUScaling()
@@ -180,7 +180,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job14_DiagnosticMessageBoxes()
+    Sub DiagnosticMessageBoxes()
         ResetForm1()
         Dim kind = Function(m As Integer) If(m Mod 6 = 0, "Whole Number", "Decimal Number")
         Dim m0 = Now.Minute
@@ -195,7 +195,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job14_Test101AddsTheRefreshDiffFilesLogRow()
+    Sub Test101AddsTheRefreshDiffFilesLogRow()
         ResetForm1()
         Test101()
         Dim row = Main().ListView2.Items.Cast(Of ListViewItem).Single()
@@ -204,7 +204,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job14_RunIncrementalsShowsTheFixedFoldersEntriesOldestFirst()
+    Sub RunIncrementalsShowsTheFixedFoldersEntriesOldestFirst()
         ResetForm1()
         Dim folder = Feed & "diffs/012618/"
         Assert.False(Directory.Exists(folder), folder & " is the test's own")
@@ -222,7 +222,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub Job14_GetsizeAndTest1000ReplayTodaysDiffsWithTheFileNameWhole()
+    Sub GetsizeAndTest1000ReplayTodaysDiffsWithTheFileNameWhole()
         ResetForm1()
         Dim day = Format(Now, "MMddyy"), today = Feed & "diffs/" & day, exemption = Feed & "diffs_exemption_backtrack/" & day
         Assert.False(Directory.Exists(today), today & " is the test's own")
