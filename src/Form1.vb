@@ -6,7 +6,7 @@ Public Class Form1
     ' The data manipulator's path without .exe; RunMacroNow cuts the first 42 characters for its process name.
     Public xlpath3 As String = "C:\Users\quadario\Desktop\MYSQL_Data_Feed\Data_Manipulator"
     ' The process that the backtrack step waits on.
-    Public bbbbb As String = "Full_dump_diffs"
+    Public fullDumpProcessName As String = "Full_dump_diffs"
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         StartupCode()

@@ -13,7 +13,7 @@ Module Module6
     ''' batch.
     ''' </summary>
     Dim dpInitiator As Object = "No"
-    Public aaaaa As String
+    Public manipulatorProcessName As String
     ''' <summary>
     ''' Turns hour 0 into "12" and returns any other hour unchanged, as text. Used after Minus12 to
     ''' get a 12-hour clock hour.
@@ -155,16 +155,15 @@ WAIT_WINSCP:
                 If p.Count > 0 Then GoTo WAIT_WINSCP
 
                 'fire document manipulator
-                Dim manipulator As New Process()
                 ' The manipulator exe is written from the embedded resource on every run,
                 ' overwriting the previous copy, and then started without waiting. The upload step
                 ' checks for it by name instead.
                 File.WriteAllBytes(Form1.xlpath3 & ".exe", My.Resources.Data_Manipulator)
-                manipulator = Process.Start(Form1.xlpath3 & ".exe", "")
+                Process.Start(Form1.xlpath3 & ".exe", "")
                 ' The manipulator's process name is xlpath3 with its first 42 characters removed,
                 ' so xlpath3 must start with a 42-character directory prefix. No ".exe" is added,
                 ' which is the form GetProcessesByName expects.
-                aaaaa = Right(Form1.xlpath3, Len(Form1.xlpath3) - 42)
+                manipulatorProcessName = Right(Form1.xlpath3, Len(Form1.xlpath3) - 42)
 
             End If
         End If
@@ -180,7 +179,7 @@ WAIT_WINSCP:
             Dim s() As Process = Nothing
             ' s is fetched only when no WinSCP process exists. OrElse keeps s.Count from being
             ' read while s is Nothing.
-            If p.Count = 0 Then s = Process.GetProcessesByName(aaaaa)
+            If p.Count = 0 Then s = Process.GetProcessesByName(manipulatorProcessName)
             ' While WinSCP or the manipulator is still running, TextBox3, TextBox4 and TextBox5
             ' are moved to the next three minutes at the current second. The tick then ends, so
             ' the check repeats a minute later.
@@ -279,7 +278,7 @@ WAIT_WINSCP:
             Form1.emailhandler = 4
             Dim p() As Process = Process.GetProcessesByName("winscp")
             Dim s() As Process = Nothing
-            If p.Count = 0 Then s = Process.GetProcessesByName(aaaaa)
+            If p.Count = 0 Then s = Process.GetProcessesByName(manipulatorProcessName)
             If p.Count > 0 OrElse s.Count > 0 Then
                 Dim HourString As String = TimeOfDay.Hour
                 If HourString > 12 Then
@@ -479,9 +478,9 @@ WAIT_WINSCP:
 
         If Form1.TextBox5.Enabled = True And Form1.TextBox4.Enabled = False And Minute(CDate(Form1.TextBox1.Text)) > Minute(CDate(Form1.TextBox5.Text)) And Second(Now) = 5 Then
             Form1.emailhandler = 6
-            ' The backtrack step waits on the process named by Form1.bbbbb, or on dtexec when that
-            ' one is absent. Only TextBox5 is moved.
-            Dim p1() As Process = Process.GetProcessesByName(Form1.bbbbb)
+            ' The backtrack step waits on the process named by Form1.fullDumpProcessName, or on dtexec
+            ' when that one is absent. Only TextBox5 is moved.
+            Dim p1() As Process = Process.GetProcessesByName(Form1.fullDumpProcessName)
             Dim s() As Process = Nothing
             If p1.Count = 0 Then s = Process.GetProcessesByName("dtexec")
             If p1.Count > 0 OrElse s.Count > 0 Then
@@ -532,7 +531,7 @@ WAIT_WINSCP:
                         ' "05 AM" is left alone and every other folder is loaded.
                         Case AddZero(Minus12(TimeOfDay.Hour)) & Format(Now, "mm tt")
                         Case Else
-                            For Each f In My.Computer.FileSystem.GetFiles((fi))
+                            For Each f In My.Computer.FileSystem.GetFiles(fi)
                                 Dim Info As New IO.FileInfo(f)
                                 Dim sze As Long = Info.Length
                                 ' A two-byte file is treated as empty and is skipped without being
@@ -557,11 +556,11 @@ WAIT_WINSCP:
                                     ' 63 characters long. The SSIS package name is that file name
                                     ' minus its last four characters, plus ".dtsx".
                                     StringToCopy = Right(f, Len(f) - 63)
-                                    My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
+                                    My.Computer.FileSystem.CopyFile(f, "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
                                     ' Shell returns at once, so every package in a folder starts
                                     ' in parallel. The WAIT_DTEXEC loop below is what holds the
                                     ' next folder back until all dtexec processes have exited.
-                                    Dim munggoso As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
+                                    Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
                                     ' This flag only arms the duplicate-removal batch for the
                                     ' current folder. It goes back to "No" once the batch has
                                     ' finished.
@@ -580,8 +579,7 @@ WAIT_DTEXEC:
                     If p.Count > 0 Then GoTo WAIT_DTEXEC
                     '----------------------tag: syp_delete_duplicates with diffs.batfile---------------------------
                     If dpInitiator = "No" Then Continue For
-                    Dim process9 As New Process()
-                    process9 = Process.Start("C:\bin\sp_delete_duplicates.bat", "")
+                    Process.Start("C:\bin\sp_delete_duplicates.bat", "")
 ' This loop has no pause. It waits until no cmd process at all is running, not only the one
 ' started for the batch file.
 BATCH_CMD:
@@ -610,7 +608,7 @@ BATCH_CMD:
         ElseIf Form1.TextBox1.Text = Form1.TextBox5.Text Then
             ' Exact-time route for the backtrack step, with the same process wait.
             Form1.emailhandler = 6
-            Dim p1() As Process = Process.GetProcessesByName(Form1.bbbbb)
+            Dim p1() As Process = Process.GetProcessesByName(Form1.fullDumpProcessName)
             Dim s() As Process = Nothing
             If p1.Count = 0 Then s = Process.GetProcessesByName("dtexec")
             If p1.Count > 0 OrElse s.Count > 0 Then
@@ -653,7 +651,7 @@ BATCH_CMD:
                     Select Case Form1.Label7.Text
                         Case AddZero(Minus12(TimeOfDay.Hour)) & Format(Now, "mm tt")
                         Case Else
-                            For Each f In My.Computer.FileSystem.GetFiles((fi))
+                            For Each f In My.Computer.FileSystem.GetFiles(fi)
                                 Dim Info As New IO.FileInfo(f)
                                 Dim sze As Long = Info.Length
                                 If sze = 2 Then Continue For
@@ -666,8 +664,8 @@ BATCH_CMD:
                                     End If
                                     Dim StringToCopy As String
                                     StringToCopy = Right(f, Len(f) - 63)
-                                    My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
-                                    Dim munggoso As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
+                                    My.Computer.FileSystem.CopyFile(f, "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
+                                    Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
                                     If f.Contains("pk_ping_diff") Then
                                         dpInitiator = "Yes"
                                     End If
@@ -680,8 +678,7 @@ WAIT_DTEXEC2:
                     If p.Count > 0 Then GoTo WAIT_DTEXEC2
                     '----------------------tag: syp_delete_duplicates with diffs.batfile---------------------------
                     If dpInitiator = "No" Then Continue For
-                    Dim process9 As New Process()
-                    process9 = Process.Start("C:\bin\sp_delete_duplicates.bat", "")
+                    Process.Start("C:\bin\sp_delete_duplicates.bat", "")
 BATCH_CMD2:
                     Dim p2() As Process = Process.GetProcessesByName("cmd")
                     If p2.Count > 0 Then GoTo BATCH_CMD2
@@ -729,7 +726,7 @@ L10:    Form1.Label16.Text = Form1.emailhandler
         Call SendErrorEmail2()
         ' The application exits after any error, so the schedule stops until the program is
         ' started again.
-        Application.[Exit]()
+        Application.Exit()
     End Sub
 
     ''' <summary>
@@ -760,7 +757,7 @@ L10:    Form1.Label16.Text = Form1.emailhandler
                 Dim StringToCopy As String
                 ' The same 63-character path prefix is assumed here as in the backtrack loop.
                 StringToCopy = Right(f, Len(f) - 63)
-                MsgBox(Left(StringToCopy, Len(StringToCopy) - 4).ToString)
+                MsgBox(Left(StringToCopy, Len(StringToCopy) - 4))
             Next
         Next
 
@@ -808,7 +805,7 @@ L10:    Form1.Label16.Text = Form1.emailhandler
                         P0.Kill()
                         P0.Close()
                     Next
-                    For Each f In My.Computer.FileSystem.GetFiles((fi))
+                    For Each f In My.Computer.FileSystem.GetFiles(fi)
                         Dim Info As New IO.FileInfo(f)
                         Dim sze As Long = Info.Length
                         If sze = 2 Then Continue For
@@ -822,8 +819,8 @@ L10:    Form1.Label16.Text = Form1.emailhandler
                             Dim StringToCopy As String
                             ' This uses the same 63-character prefix rule as the backtrack loop.
                             StringToCopy = Right(f, Len(f) - 63)
-                            My.Computer.FileSystem.CopyFile((f), "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
-                            Dim munggoso As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
+                            My.Computer.FileSystem.CopyFile(f, "C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & StringToCopy, True)
+                            Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " & """" & "C:\Users\quadario\Desktop\SSIS_Packages\" & Left(StringToCopy, Len(StringToCopy) - 4) & ".dtsx" & """", AppWinStyle.NormalFocus)
                         End If
                     Next
             End Select
