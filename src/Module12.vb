@@ -6,29 +6,28 @@ Module Module12
         ' Any failing statement, such as a checksum on a missing file, is skipped and execution
         ' continues.
         On Error Resume Next
-        Dim testing1 As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("notepad")
+        Dim notepads As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("notepad")
 
         ' Excel processes are killed only when no notepad process is running.
-        If testing1.Count > 0 Then
+        If notepads.Count > 0 Then
         Else
 
-            Dim name4 As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
+            Dim excels As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
 
-            For Each prov2 As System.Diagnostics.Process In name4
-                prov2.Kill()
-                prov2.Close()
+            For Each proc As System.Diagnostics.Process In excels
+                proc.Kill()
+                proc.Close()
             Next
 
         End If
         For Each item8 As ListViewItem In Form1.ListView8.Items
 
-            Dim item_each8 As String = item8.Text
             ' An empty item ends the whole scan, so items after it are never checked.
             If item8.Text = "" Then
                 Exit Sub
             End If
 
-            Dim hash1 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item_each8 & ".csv")
+            Dim hash1 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item8.Text & ".csv")
 
 
             ' ListView6 receives one entry per name, in ListView8 order, and Test013 pairs the two
@@ -47,12 +46,11 @@ Module Module12
 
         For Each item8 As ListViewItem In Form4.ListView8.Items
 
-            Dim item_each8 As String = item8.Text
             If item8.Text = "" Then
                 Exit Sub
             End If
 
-            Dim hash7 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item_each8 & ".csv")
+            Dim hash7 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item8.Text & ".csv")
 
 
             Dim item9 As New ListViewItem(hash7)
@@ -66,27 +64,26 @@ Module Module12
     ''' </summary>
     Sub CheckTimeStamp3()
         On Error Resume Next
-        Dim testing1 As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("notepad")
+        Dim notepads As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("notepad")
 
-        If testing1.Count > 0 Then
+        If notepads.Count > 0 Then
         Else
 
-            Dim name4 As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
+            Dim excels As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("EXCEL")
 
-            For Each prov2 As System.Diagnostics.Process In name4
-                prov2.Kill()
-                prov2.Close()
+            For Each proc As System.Diagnostics.Process In excels
+                proc.Kill()
+                proc.Close()
             Next
 
         End If
         For Each item8 As ListViewItem In Form1.ListView10.Items
 
-            Dim item_each8 As String = item8.Text
             If item8.Text = "" Then
                 Exit Sub
             End If
 
-            Dim hash1 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item_each8 & ".csv")
+            Dim hash1 As String = FileChecksum.IntegrityCheck("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & item8.Text & ".csv")
 
 
             Dim item9 As New ListViewItem(hash1)

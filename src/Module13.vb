@@ -6,37 +6,36 @@ Module Module13
     Sub Test013()
 
         On Error Resume Next
-        Dim Counting8 As Integer
-        For Counting8 = 0 To Form1.ListView6.Items.Count - 1
-            Form1.ListView6.Items(Counting8).Selected = True
-            Form1.ListView8.Items(Counting8).Selected = True
+        Dim i As Integer
+        For i = 0 To Form1.ListView6.Items.Count - 1
+            Form1.ListView6.Items(i).Selected = True
+            Form1.ListView8.Items(i).Selected = True
 
         Next
 
-        Dim newval8 As Integer = 0
+        Dim row As Integer = 0
 
         ' The walk stops at the first empty name in ListView8 or past its last item. ListView6 is
         ' read at the same index, so both lists must stay aligned.
-        Do Until newval8 >= Form1.ListView8.Items.Count OrElse Form1.ListView8.Items(newval8).Text = ""
+        Do Until row >= Form1.ListView8.Items.Count OrElse Form1.ListView8.Items(row).Text = ""
 
 
             Dim sampl As FileInfo
-            sampl = My.Computer.FileSystem.GetFileInfo("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & Form1.ListView8.Items(newval8).Text & ".csv")
-            Dim temp50 As String = Form1.ListView8.Items(newval8).Text
+            sampl = My.Computer.FileSystem.GetFileInfo("C:\Users\quadario\Desktop\MYSQL_Data_Feed\" & Form1.ListView8.Items(row).Text & ".csv")
 
             ' Files whose stored checksum differs from their current checksum are listed in
             ' ListView7.
-            If Form1.ListView6.Items(newval8).Text = FileChecksum.IntegrityCheck(sampl.FullName) Then
+            If Form1.ListView6.Items(row).Text = FileChecksum.IntegrityCheck(sampl.FullName) Then
 
 
-                newval8 = newval8 + 1
+                row = row + 1
             Else
 
-                Dim item121 As New ListViewItem(temp50)
+                Dim item121 As New ListViewItem(Form1.ListView8.Items(row).Text)
 
                 Form1.ListView7.Items.Add(item121)
 
-                newval8 = newval8 + 1
+                row = row + 1
             End If
         Loop
 
