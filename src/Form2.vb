@@ -125,12 +125,10 @@ Public Class Form2
             processInfo.WindowStyle = ProcessWindowStyle.Hidden
             Process.Start(processInfo)
 
-            Dim myprocess As New Process
-            ' Neither tool is waited on, so both run alongside the rest of this method, and the
-            ' second Start overwrites myprocess.
-            myprocess = Process.Start("C:\Users\appuser\Desktop\Stuffs\Full_dump_diffs.exe", "")
+            ' Neither tool is waited on, so both run alongside the rest of this method.
+            Process.Start("C:\Users\appuser\Desktop\Stuffs\Full_dump_diffs.exe", "")
 
-            myprocess = Process.Start("C:\Users\appuser\Desktop\Stuffs\DeleteDups.exe", "")
+            Process.Start("C:\Users\appuser\Desktop\Stuffs\DeleteDups.exe", "")
 
 
             ' This log row records when the tools were launched, not when they finished.

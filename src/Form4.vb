@@ -130,7 +130,7 @@ Public Class Form4
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         ' True only when the minute divides by 6. For example, 18/6 = 3 matches its truncation,
         ' but 19/6 does not.
-        If CDbl(Decimal.Truncate(Minute(Now) / 6)) = Minute(Now) / 6 Then
+        If Decimal.Truncate(Minute(Now) / 6) = Minute(Now) / 6 Then
             Timer4.Enabled = True
             Timer2.Enabled = False
         End If

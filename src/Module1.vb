@@ -7,7 +7,7 @@ Module Module1
             Else
                 ' Quotes are stripped so the name cannot close the quoted path early; Shell
                 ' returns without waiting for dtexec.
-                Dim intstr As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + Chr(34) + "C:\Users\svcetl\Desktop\SSIS_Packages\" & Item.Text.Replace(Chr(34), "") & ".dtsx" + Chr(34), 1, False)
+                Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + ControlChars.Quote + "C:\Users\svcetl\Desktop\SSIS_Packages\" & Item.Text.Replace(ControlChars.Quote, "") & ".dtsx" + ControlChars.Quote, AppWinStyle.NormalFocus, False)
             End If
         Next
     End Sub
@@ -18,7 +18,7 @@ Module Module1
             If Item.SubItems(1).Text = "" Then
                 Exit Sub
             Else
-                Dim intstr As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + Chr(34) + "C:\Users\svcetl\Desktop\SSIS_Packages\" & Item.SubItems(1).Text.Replace(Chr(34), "") & ".dtsx" + Chr(34), 1, False)
+                Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + ControlChars.Quote + "C:\Users\svcetl\Desktop\SSIS_Packages\" & Item.SubItems(1).Text.Replace(ControlChars.Quote, "") & ".dtsx" + ControlChars.Quote, AppWinStyle.NormalFocus, False)
             End If
         Next
     End Sub
@@ -33,7 +33,7 @@ Module Module1
             Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo("C:\Users\svcetl\Desktop\MYSQL_Data_Feed\" + mycsv + ".csv")
             Dim fileSize As Long = fileInfo.Length
             If fileSize = 0 Then Continue For
-            Dim intstr As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + Chr(34) + "C:\Users\svcetl\Desktop\SSIS_Packages\" + mycsv + ".dtsx" + Chr(34), 1, False)
+            Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + ControlChars.Quote + "C:\Users\svcetl\Desktop\SSIS_Packages\" + mycsv + ".dtsx" + ControlChars.Quote, AppWinStyle.NormalFocus, False)
         Next
         ' An empty list starts nothing, so no cleanup runs.
         If Form1.ListView7.Items.Count = 0 Then Exit Sub
@@ -46,8 +46,7 @@ Module Module1
                 Continue While
             End If
 
-            Dim file2 As New Process
-            file2 = Process.Start("C:\bin\sp_delete_duplicates.bat", "")
+            Process.Start("C:\bin\sp_delete_duplicates.bat", "")
             Exit While
         End While
     End Sub
@@ -63,7 +62,7 @@ Module Module1
             Dim fileInfo As System.IO.FileInfo = New System.IO.FileInfo("C:\Users\svcetl\Desktop\MYSQL_Data_Feed\" + mycsv + ".csv")
             Dim fileSize As Long = fileInfo.Length
             If fileSize = 0 Then Continue For
-            Dim intstr As String = Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + Chr(34) + "C:\Users\svcetl\Desktop\SSIS_Packages\" + mycsv + ".dtsx" + Chr(34), 1, False)
+            Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f " + ControlChars.Quote + "C:\Users\svcetl\Desktop\SSIS_Packages\" + mycsv + ".dtsx" + ControlChars.Quote, AppWinStyle.NormalFocus, False)
         Next
 
         If Form1.ListView11.Items.Count = 0 Then Exit Sub
@@ -74,8 +73,7 @@ Module Module1
                 Continue While
             End If
 
-            Dim file2 As New Process
-            file2 = Process.Start("C:\bin\sp_delete_duplicates3.bat", "")
+            Process.Start("C:\bin\sp_delete_duplicates3.bat", "")
             Exit While
         End While
     End Sub

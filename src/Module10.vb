@@ -16,15 +16,13 @@ Module Module10
         omail.Body = sBody
         omail.To = sTo
         omail.CC = sCC
-        Dim Source As String = (sFilename) 'attachment path
-        Dim Filenameby As String = sDisplayname 'File name 
         If sFilename <> "" Then
             Dim oAttch As Attachment
             ' Position is the body length, so the attachment sits after the text, e.g. a
             ' 30-character body gives 30.
-            Dim iPosition As Integer = Int(sBody.Length)
+            Dim iPosition As Integer = sBody.Length
             Dim oAttachs As Attachments = omail.Attachments
-            oAttch = oAttachs.Add(Source, , iPosition, Filenameby)
+            oAttch = oAttachs.Add(sFilename, , iPosition, sDisplayname)
         End If
         omail.Send()
     End Sub

@@ -8,7 +8,7 @@ Module Module14
 
         ' True only when the current minute is a multiple of six. For example, minute 18 gives
         ' exactly 3, while minute 20 gives 3.33.
-        If Convert.ToDouble(Decimal.Truncate(CDec(Minute(Now) / 6))) = Minute(Now) / 6 Then
+        If Decimal.Truncate(Minute(Now) / 6) = Minute(Now) / 6 Then
 
             MsgBox("Whole Number")
         Else

@@ -35,14 +35,12 @@ Module Module15
             Dim hash As HashAlgorithm = New SHA512Managed()
             Dim hashedBytes() As Byte = hash.ComputeHash(bytesToHash)
 
-        Dim base64str = System.Convert.ToBase64String(hashedBytes)
-        Return base64str
+        Return System.Convert.ToBase64String(hashedBytes)
 
     End Function
 
     Sub hashed()
-        Dim timeline = Hash512("C:\Users\Admin\Desktop\MYSQL_Data_Feed\sg_powerbidata_diff.csv")
-        MsgBox(timeline)
+        MsgBox(Hash512("C:\Users\Admin\Desktop\MYSQL_Data_Feed\sg_powerbidata_diff.csv"))
     End Sub
 
     Sub Checkform()

@@ -41,20 +41,17 @@ Module Module2
         outlookMailItem.To = sTo
         outlookMailItem.CC = sCC
 
-        Dim pfilepath As String = sFilename
-        Dim pdisplayname As String = sDisplayname
-
         ' In VB, Nothing compares equal to "", so an unset path also skips the attachment.
         If sFilename <> "" Then
 
             'get length of email body
-            Dim mbodylength As Integer = Int(sBody.Length)
+            Dim mbodylength As Integer = sBody.Length
 
             Dim oAttachs As Outlook.Attachments = outlookMailItem.Attachments
 
             ' Position is set to the body length, which places the attachment after the last
             ' character. For example, a 120-character body gives position 120.
-            Dim oAttach As Outlook.Attachment = oAttachs.Add(pfilepath, Type:=Reflection.Missing.Value, Position:=mbodylength, DisplayName:=pdisplayname)
+            Dim oAttach As Outlook.Attachment = oAttachs.Add(sFilename, Type:=Reflection.Missing.Value, Position:=mbodylength, DisplayName:=sDisplayname)
 
         End If
 
@@ -82,8 +79,7 @@ Module Module2
     ''' elsewhere.
     ''' </summary>
     Public Function AppPath()
-        Dim path As String = AppDomain.CurrentDomain.BaseDirectory
-        Return path
+        Return AppDomain.CurrentDomain.BaseDirectory
     End Function
 
     ''' <summary>
@@ -127,7 +123,7 @@ Module Module2
     ''' comes back as an Object holding a Double.
     ''' </summary>
     Private Function NearestHundred(ByVal num As Long)
-        Return Math.Round(num / CDbl(100), 0) * CDbl(100)
+        Return Math.Round(num / 100, 0) * 100
     End Function
 
     ''' <summary>

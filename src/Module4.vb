@@ -164,7 +164,7 @@ CheckFg10:      wait2(5)
                 ' From here on, an error such as a missing dated folder moves to the next
                 ' statement instead of stopping the run.
                 On Error Resume Next
-                Dim dpInitiator As String = InputBox("cn_powerbidata_diff" & vbNewLine &
+                Dim chosenDiff As String = InputBox("cn_powerbidata_diff" & vbNewLine &
                                  "cn_carrierdata_diff" & vbNewLine &
                                  "pk_powerbidata_diff" & vbNewLine &
                                  "pk_carrierdata_diff" & vbNewLine &
@@ -205,13 +205,11 @@ CheckFg10:      wait2(5)
                 Dim pStart1 As New ProcessStartInfo("notepad.exe") With {.WindowStyle = ProcessWindowStyle.Hidden}
                 Process.Start(pStart1)
 
-                Dim myProcess1 As New Process
-
-                myProcess1 = Process.Start("C:\Users\opsoperator\Desktop\Stuffs\Full_dump_diffs.exe", "")
+                Process.Start("C:\Users\opsoperator\Desktop\Stuffs\Full_dump_diffs.exe", "")
 
                 Form1.Label6.Text = "Yes"
 
-                If dpInitiator = "All" Then
+                If chosenDiff = "All" Then
 
                     Form1.Timer5.Enabled = True
 
@@ -327,14 +325,14 @@ CheckFg10:      wait2(5)
                                         ' Substring match, so the choice must be spelled as
                                         ' listed. Files for other feeds are passed over, not
                                         ' loaded, and an empty choice loads none.
-                                        If dpInitiator <> "" AndAlso foundFile.Contains(dpInitiator) Then
+                                        If chosenDiff <> "" AndAlso foundFile.Contains(chosenDiff) Then
 
                                             ' The copy keeps the diff file's own name, and each
                                             ' matching file overwrites the previous one before its
                                             ' package runs.
                                             My.Computer.FileSystem.CopyFile(foundFile, "C:\Users\opsoperator\Desktop\MYSQL_Data_Feed\" & IO.Path.GetFileName(foundFile), True)
 
-                                            Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f ""C:\Users\opsoperator\Desktop\SSIS_Packages\" & dpInitiator & ".dtsx"" ", vbNormalFocus)
+                                            Shell("C:\Program Files (x86)\Microsoft SQL Server\140\DTS\Binn\dtexec.exe /f ""C:\Users\opsoperator\Desktop\SSIS_Packages\" & chosenDiff & ".dtsx"" ", vbNormalFocus)
                                         End If
                                     End If
                                 End If
@@ -477,8 +475,7 @@ CheckFg:    wait2(5)
             ' batch finishes.
             If dpInitiator2 = "No" Then Continue For
 
-            Dim myProcess3 As New Process
-            myProcess3 = Process.Start("C:\bin\sp_delete_duplicates.bat", "")
+            Process.Start("C:\bin\sp_delete_duplicates.bat", "")
 
 ' Waits until no cmd process exists on the machine, including ones not started by this batch.
 Check:      Dim chk2() As Process = Process.GetProcessesByName("cmd")
@@ -501,13 +498,9 @@ Err_Handler:
     ''' </summary>
     Function ValidateDateTimeForError(ByVal checkInputValue As String) As Boolean
         'Checks to see input is a valid date-time
-        Dim myStyle1 As DateTimeStyles : Dim myResultDate1 As DateTime
+        Dim myResultDate1 As DateTime
         Dim format() As String = {"MM-d-yyyy H:mm", "MM-dd-yyyy H:mm", "M-dd-yyyy H:mm", "M-d-yyyy H:mm"}
-        Dim returnvalue As String
-        If DateTime.TryParseExact(checkInputValue, format, CultureInfo.InvariantCulture, myStyle1, myResultDate1) Then
-            returnvalue = True
-        Else : returnvalue = False
-        End If : Return returnvalue
+        Return DateTime.TryParseExact(checkInputValue, format, CultureInfo.InvariantCulture, DateTimeStyles.None, myResultDate1)
     End Function
 
     Public Sub DataManipulator()
@@ -517,7 +510,7 @@ Err_Handler:
         xlsWorkBook = xlsApp.Workbooks.Open("C:\Users\Admin\Desktop\MYSQL_Data_Feed\pk_powerbidata.csv")
         xlsWorkSheet = xlsWorkBook.Sheets("pk_powerbidata")
 
-        Dim strFile1 As Integer = xlsWorkSheet.UsedRange.Rows.Count
+        Dim rowCount As Integer = xlsWorkSheet.UsedRange.Rows.Count
 
         'Remove quotes
         xlsWorkSheet.Range("A:A").TextToColumns(Destination:=xlsWorkSheet.Range("A:A"), DataType:=Excel.XlTextParsingType.xlDelimited, FieldInfo:={1, 1}, TextQualifier:=Excel.XlTextQualifier.xlTextQualifierNone, TrailingMinusNumbers:=True)
@@ -541,7 +534,7 @@ Err_Handler:
         xlsWorkSheet.Range("BS:BV").Replace("-", "/")
 
         ' Row 1 is the header. The row count comes from UsedRange, taken before the replacements.
-        For r = 2 To strFile1
+        For r = 2 To rowCount
             Dim cell As Excel.Range = xlsWorkSheet.Cells(r, 13)
             Dim cellv = cell.Value
             If IsDate(cellv) Then

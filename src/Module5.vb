@@ -26,7 +26,7 @@ Module Module5
     ' Alerts are off only while the workbook opens, so the hidden instance raises no prompts.
     skExcelApp.DisplayAlerts = False
     skExcelApp.Visible = False
-    Dim Ook As Excel.Workbook = skExcelApp.Workbooks.Open(path + "Column_Header.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
+    skExcelApp.Workbooks.Open(path + "Column_Header.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
 
     skExcelApp.DisplayAlerts = True
 
@@ -43,7 +43,7 @@ Module Module5
     Dim skExcelApp As New Excel.Application
 
     skExcelApp.DisplayAlerts = False
-    Dim Ook As Excel.Workbook = skExcelApp.Workbooks.Open(path + "Column_Header_diff.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
+    skExcelApp.Workbooks.Open(path + "Column_Header_diff.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
 
     skExcelApp.DisplayAlerts = True
 
@@ -119,7 +119,7 @@ Module Module5
     Dim skExcelApp As New Excel.Application
 
     skExcelApp.DisplayAlerts = False
-    Dim Ook As Excel.Workbook = skExcelApp.Workbooks.Open(path + "pk_prod.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
+    skExcelApp.Workbooks.Open(path + "pk_prod.xlsm", Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing)
 
     skExcelApp.DisplayAlerts = True
 
